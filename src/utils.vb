@@ -1,0 +1,315 @@
+Imports Microsoft.Win32
+Imports System.IO
+Imports System.Runtime.InteropServices
+
+Public Class utils
+    ''*****************************************
+    '' Eventos para mostrar información
+    ''*****************************************
+#Region "Eventos"
+    Event DisplayDetails(ByVal strFileName As String)
+#End Region
+
+    ''*****************************************
+    '' Borrado de archivos
+    ''*****************************************
+#Region "Borrado de archivos"
+    ''*****************************************
+    '' Borra el contenido de un directorio y
+    '' Es llamada repetidamente para un directorio completo
+    ''*****************************************
+    Sub DeleteFilesFolders(ByVal strSourcePath As String)
+        Dim blnTmp As Boolean = True
+        Dim bytAttributes As FileAttributes
+
+        ' A path that is not an existing directory is treated as a single file. If no such
+        ' file exists either, nothing happens and no event is raised.
+        Dim dirInfo As New DirectoryInfo(strSourcePath)
+        Dim fiTmp As FileInfo
+
+        If dirInfo.Exists = False Then
+            ' Borra los archivos de un directorio 
+            Try
+
+                fiTmp = New FileInfo(strSourcePath)
+                If fiTmp.Exists = blnTmp Then
+                    ' Guarda los atributos actuales
+                    bytAttributes = fiTmp.Attributes
+                    ' Elimina los atributos de la carpeta
+                    fiTmp.Attributes = FileAttributes.Normal
+                    fiTmp.Delete()
+                    RaiseEvent DisplayDetails(fiTmp.Name)
+                End If
+
+            Catch oEx As Exception
+                ' Si almacenó el valor original del atributo del archivo
+                ' Restaura el valor original en la carpeta
+                fiTmp.Attributes = bytAttributes
+            End Try
+        Else
+            Dim bytTmpAttributes As FileAttributes
+            ' Borra los subdirectorios
+            Dim strTmp As DirectoryInfo
+            Dim astrTmp() As DirectoryInfo = dirInfo.GetDirectories
+
+            For Each strTmp In astrTmp
+                Try
+                    ' Almacena el valor actual de los atributos del directorio
+                    bytTmpAttributes = strTmp.Attributes
+
+                    ' Elimina los atributos del directorio
+                    strTmp.Attributes = FileAttributes.Normal
+                    ' Recursing first clears the read-only flags of everything below this
+                    ' folder. Without that, the recursive Delete(True) could fail on read-only
+                    ' files.
+                    DeleteFilesFolders(strSourcePath & "\" & strTmp.ToString())
+
+                    ' This line is reached only if the recursion returned, so any failure here
+                    ' leaves the subfolder in place and goes to the Catch.
+                    strTmp.Delete(True)
+                    ' DisplayDetails is raised only after a successful delete, and it reports
+                    ' the short name, not the full path.
+                    RaiseEvent DisplayDetails(strTmp.Name)
+                Catch oEx As Exception
+                    ' Si se borra el directorio verifica sus atributos originales
+                    strTmp.Attributes = bytTmpAttributes
+                End Try
+            Next
+
+            ' Borra los archivos del folder
+            Dim fl As FileInfo
+
+            ' Files are handled after subfolders. The folder passed in is emptied but never
+            ' deleted itself.
+            For Each fl In dirInfo.GetFiles
+                Try
+                    ' Guarda los atributos actuales
+                    bytAttributes = fl.Attributes
+                    ' Elimina los atributos de la carpeta
+                    fl.Attributes = FileAttributes.Normal
+                    fl.Delete()
+                    RaiseEvent DisplayDetails(fl.Name)
+                Catch oEx As Exception
+                    ' Si almacenó el valor original del atributo del archivo
+                    ' Restaura el valor original en la carpeta
+                    fl.Attributes = bytAttributes
+                End Try
+            Next
+        End If
+    End Sub
+
+    ' Para limpiar archivos del sistema
+    Sub DeleteSystemFilesFolders(ByVal strSourcePath As String, ByVal strType As String)
+
+        Dim dirInfo As New DirectoryInfo(strSourcePath)
+        ' The folder's own attributes are saved before clearing, so they can be put back at
+        ' the end.
+        Dim DirAttr As FileAttributes = dirInfo.Attributes
+        Dim bytAttributes As FileAttributes
+
+        '' Limpiar atributos...
+        dirInfo.Attributes = FileAttributes.Normal
+        ' Borra los subdirectorios
+        Dim strTmp As DirectoryInfo
+        Dim bytTmpAttributes As FileAttributes
+
+        Dim astrTmp() As DirectoryInfo = dirInfo.GetDirectories
+
+        ' If GetDirectories throws, the exception leaves this method and the folder keeps the
+        ' Normal attribute.
+        For Each strTmp In astrTmp
+            Try
+                ' Almacena el valor actual de los atributos del directorio
+                bytTmpAttributes = strTmp.Attributes
+
+                ' Elimina los atributos del directorio
+                strTmp.Attributes = FileAttributes.Normal
+                ' The same strType goes down every level, so cookie entries in nested
+                ' temporary folders are kept as well.
+                DeleteSystemFilesFolders(strSourcePath & "\" & strTmp.ToString(), strType)
+
+                strTmp.Delete(True)
+                RaiseEvent DisplayDetails(strTmp.Name)
+            Catch oEx As Exception
+                ' Si se borra el directorio verifica sus atributos originales
+                strTmp.Attributes = bytTmpAttributes
+            End Try
+        Next
+        ' Borra los archivos del folder
+        Dim fl As FileInfo
+
+        For Each fl In dirInfo.GetFiles
+
+
+            ' The cookie check is ordinal and case-sensitive. It applies only when strType is
+            ' exactly "Temp".
+            Try
+                ' No borra los ficheros de cookies si se pide limpiar temporales
+                ' (xa q son ficheros protegidos... )
+                If strType = "Temp" AndAlso fl.Name.StartsWith("Cookie:", StringComparison.Ordinal) Then Continue For
+                ' Guarda los atributos actuales
+                bytAttributes = fl.Attributes
+
+                ' Elimina los atributos de la carpeta
+                fl.Attributes = FileAttributes.Normal
+                fl.Delete()
+                RaiseEvent DisplayDetails(fl.Name)
+            Catch oEx As Exception
+                ' Si almacenó el valor original del atributo del archivo
+                ' Restaura el valor original en la carpeta
+                fl.Attributes = bytAttributes
+            End Try
+        Next
+        '' Ver si se restauran los atributos...
+        dirInfo.Attributes = DirAttr
+    End Sub
+#End Region
+
+    ''*****************************************
+    '' Borrado del registro
+    ''*****************************************
+#Region "Borrado de registro"
+    Sub DeleteRegistryValues(ByVal strValue As String)
+        Dim rgyKey As RegistryKey
+
+        ' strValue is "HIVE\subkey path\name", e.g. "HKEY_CURRENT_USER\Software\X\Name" gives
+        ' value "HKEY_CURRENT_USER", key "Software\X" and endKey "Name". With fewer than two
+        ' backslashes, Substring gets a negative length and throws.
+        Dim value As String = strValue.Substring(0, InStr(strValue, "\") - 1)
+        Dim key As String = strValue.Substring(Trim(value).Length + 1)
+        key = key.Substring(0, InStrRev(key, "\") - 1)
+        ' InStrRev is 1-based, so its result is the 0-based index just past the last
+        ' backslash.
+        Dim endKey As String = strValue.Substring(InStrRev(strValue, "\"))
+        Dim str As String
+
+        str = value.ToUpper
+        ' Only full hive names match, in any case. For any other name rgyKey stays Nothing and
+        ' nothing is deleted.
+        Select Case str
+            Case "HKEY_CLASSES_ROOT"
+                rgyKey = Registry.ClassesRoot.OpenSubKey(key, True)
+            Case "HKEY_CURRENT_USER"
+                rgyKey = Registry.CurrentUser.OpenSubKey(key, True)
+            Case "HKEY_LOCAL_MACHINE"
+                rgyKey = Registry.LocalMachine.OpenSubKey(key, True)
+            Case "HKEY_USERS"
+                rgyKey = Registry.Users.OpenSubKey(key, True)
+            Case "HKEY_CURRENT_CONFIG"
+                rgyKey = Registry.CurrentConfig.OpenSubKey(key, True)
+        End Select
+
+        If rgyKey Is Nothing = False Then
+
+            ' A last segment of "*" empties the key: all its values, then its subkeys. The key
+            ' itself stays.
+            If Trim(endKey) = "*" Then
+                Dim astrNames(), astrTmp() As String
+                Dim intTmp As Integer
+
+                ' Borra los valores
+                astrNames = rgyKey.GetValueNames
+
+                For intTmp = 0 To UBound(astrNames)
+                    ' Borra el valor
+                    Try
+                        rgyKey.DeleteValue(astrNames(intTmp))
+                        RaiseEvent DisplayDetails(astrNames(intTmp))
+                    Catch oEx As Exception
+                        ' No borra los que están protegidos
+                    End Try
+                Next
+
+                ' Borra las subclaves
+                astrTmp = rgyKey.GetSubKeyNames
+
+                For intTmp = 0 To UBound(astrTmp)
+                    ' Borra el valor
+                    Try
+                        ' DeleteSubKey fails on subkeys that have children of their own. Such
+                        ' subkeys are skipped silently.
+                        rgyKey.DeleteSubKey(astrTmp(intTmp))
+                        RaiseEvent DisplayDetails(astrTmp(intTmp))
+                    Catch oEx As Exception
+                        ' No borra los que están protegidos
+                    End Try
+                Next
+            Else
+                ' Borra el valor
+                Try
+                    ' Registry value names are not case-sensitive, so lowering still finds the
+                    ' value. The event reports the lowered name.
+                    rgyKey.DeleteValue(endKey.ToLower)
+                    RaiseEvent DisplayDetails(endKey.ToLower)
+                Catch oEx As Exception
+                    ' No borra los que están protegidos
+                End Try
+            End If
+
+        End If
+    End Sub
+#End Region
+
+    ''*****************************************
+    '' Inicio con windows
+    ''*****************************************
+#Region "Inicio con windows"
+    Sub RunOnStartup(ByVal blnSet As Boolean)
+        Dim blnTmp As Boolean = True
+        Dim rgyValue As RegistryKey
+        Dim strTemp As String = "Software\Microsoft\Windows\CurrentVersion\Run"
+        Dim strName, strPath, strTmp() As String
+        Dim intLoop As Integer
+        Dim blnFound As Boolean
+
+        ' If the Run key cannot be opened for writing, nothing is changed.
+        rgyValue = Registry.CurrentUser.OpenSubKey(strTemp, True)
+        strName = Application.ProductName
+        strPath = Application.ExecutablePath & " Auto"
+
+        If rgyValue Is Nothing = False Then
+            ' Saca la lista de valores actuales (el inicio)
+            strTmp = rgyValue.GetValueNames
+            ' Busca el directorio
+            For intLoop = 0 To UBound(strTmp)
+                If strTmp(intLoop) = strName Then
+                    blnFound = True
+                    Exit For
+                End If
+            Next
+
+            ' Borra si encontro el valor
+            If blnFound = blnTmp Then
+                ' Any existing entry is removed first. With blnSet False this only removes it.
+                ' With True it is written again with the current path.
+                rgyValue.DeleteValue(strName)
+            End If
+
+            ' Lo agrega si lo requiere
+            If blnSet = blnTmp Then
+                ' The value is the executable path followed by the " Auto" argument, under the
+                ' product name.
+                rgyValue.SetValue(strName, strPath)
+            End If
+        End If
+    End Sub
+
+#End Region
+
+    ''*****************************************
+    '' Centra tu formulario
+    ''*****************************************
+#Region "Centra tu formulario"
+    Sub CenterForm(ByRef frm As System.Windows.Forms.Form)
+        ' Centrar...
+        Dim ScreenSize As System.Windows.Forms.Screen
+
+        ' Get info about the current screen size. 
+        ScreenSize = System.Windows.Forms.Screen.FromControl(frm)
+        ' Center the form within the current screen. 
+        frm.Left = Convert.ToInt32((ScreenSize.Bounds.Width - frm.Width) / 2)
+        frm.Top = Convert.ToInt32((ScreenSize.Bounds.Height - frm.Height) / 2)
+    End Sub
+#End Region
+
+End Class
