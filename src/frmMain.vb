@@ -292,7 +292,9 @@ Public Class frmMain
             'Toggle the Apply and Run buttons
             Common.ToggleApplyBtn(Me)
 
-            If itemChanged = Checked Then
+            ' As in ToggleApplyBtn, nothing changes while the form is hidden, as when Start checks the
+            ' saved items.
+            If itemChanged = Checked AndAlso Visible Then
                 btnApply.Enabled = True
                 btnRun.Enabled = False
             End If
