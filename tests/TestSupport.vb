@@ -114,9 +114,12 @@ Imports System.Runtime.ExceptionServices
             Sub()
                 intTicks += 1
                 If intTicks > 200 AndAlso objFailure Is Nothing Then objFailure = New TimeoutException("step " & intStep & " never finished")
+                If objFailure IsNot Nothing AndAlso Application.OpenForms.Count > 0 Then
+                    Application.OpenForms(0).BeginInvoke(New MethodInvoker(AddressOf CloseAll))
+                    Return
+                End If
                 Dim frmTop As Form = TopForm()
                 If frmTop Is Nothing Then Return
-                If objFailure IsNot Nothing Then frmTop.BeginInvoke(New MethodInvoker(AddressOf CloseAll)) : Return
                 If blnBusy OrElse intStep >= arrSteps.Length Then Return
                 blnBusy = True
                 frmTop.BeginInvoke(New MethodInvoker(
