@@ -79,9 +79,9 @@
             End Function,
             Function(frm)
                 frmDetails = CType(frm, frmCustomDetails)
-                Assert.That(ListedEntries(frmDetails), [Is].EqualTo({m_Folder}))
+                Assert.That(TestSupport.Listed(frmDetails.lvwDetails), [Is].EqualTo({m_Folder}))
                 frmDetails.rbnRegistryEntries.Checked = True
-                Assert.That(ListedEntries(frmDetails), [Is].EqualTo({"HKEY_CURRENT_USER\Software\cytefenTest\Name"}))
+                Assert.That(TestSupport.Listed(frmDetails.lvwDetails), [Is].EqualTo({"HKEY_CURRENT_USER\Software\cytefenTest\Name"}))
                 frmDetails.rbnFolders.Checked = True
                 Return TestSupport.Click(frm, "Add")
             End Function,
@@ -92,7 +92,7 @@
                 Return TestSupport.Click(frm, "OK")
             End Function,
             Function(frm)
-                Assert.That(ListedEntries(frmDetails), [Is].EqualTo({m_Folder, strSecond}))
+                Assert.That(TestSupport.Listed(frmDetails.lvwDetails), [Is].EqualTo({m_Folder, strSecond}))
                 frmDetails.lvwDetails.Items(1).Selected = True
                 Return TestSupport.Click(frm, "Edit")
             End Function,
@@ -101,20 +101,17 @@
                 Return TestSupport.Click(frm, "OK")
             End Function,
             Function(frm)
-                Assert.That(ListedEntries(frmDetails), [Is].EqualTo({m_Folder, strThird}))
+                Assert.That(TestSupport.Listed(frmDetails.lvwDetails), [Is].EqualTo({m_Folder, strThird}))
                 Assert.That(TestSupport.ReadIni("Logs.xml"), Does.Contain(strThird).And.Not.Contain(strSecond))
                 frmDetails.lvwDetails.Items(0).Selected = True
                 Return TestSupport.Click(frm, "Delete")
             End Function,
             Function(frm) TestSupport.Click(frm, "Yes"),
             Function(frm)
-                Assert.That(ListedEntries(frmDetails), [Is].EqualTo({strThird}))
+                Assert.That(TestSupport.Listed(frmDetails.lvwDetails), [Is].EqualTo({strThird}))
                 Return TestSupport.Click(frm, "Close")
             End Function,
-            Function(frm)
-                frm.Close()
-                Return True
-            End Function)
+            AddressOf TestSupport.CloseWindow)
         Assert.That(TestSupport.ReadIni("Logs.xml"), Does.Not.Contain(m_Folder & "<").And.Contain("cytefenTest\Name"))
     End Sub
 
@@ -176,10 +173,7 @@
                 frm.Close()
                 Return True
             End Function,
-            Function(frm)
-                frm.Close()
-                Return True
-            End Function)
+            AddressOf TestSupport.CloseWindow)
         Assert.That(File.Exists(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "help", "faq.htm")), [Is].True)
     End Sub
 
@@ -192,13 +186,5 @@
         frm.btnOK.PerformClick()
         Assert.That({frm.ErrProvider.GetError(frm.txtName), frm.ErrProvider.GetError(frm.txtValue)}, [Is].EqualTo({strNameError, strValueError}), strName & " / " & strValue)
     End Sub
-
-    Private Shared Function ListedEntries(ByVal frm As frmCustomDetails) As String()
-        Dim lstEntries As New List(Of String)
-        For Each itm As ListViewItem In frm.lvwDetails.Items
-            lstEntries.Add(itm.Text)
-        Next
-        Return lstEntries.ToArray
-    End Function
 
 End Class

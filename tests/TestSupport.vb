@@ -170,6 +170,20 @@ Imports System.Runtime.ExceptionServices
         Throw New AssertionException("no button " & strText & " on " & frm.Text)
     End Function
 
+    ''' <summary>A step that closes the window on top.</summary>
+    Public Shared Function CloseWindow(ByVal frm As Form) As Boolean
+        frm.Close()
+        Return True
+    End Function
+
+    Public Shared Function Listed(ByVal lvw As ListView) As String()
+        Dim lstItems As New List(Of String)
+        For Each itm As ListViewItem In lvw.Items
+            lstItems.Add(itm.Text)
+        Next
+        Return lstItems.ToArray
+    End Function
+
     Private Shared Function AllControls(ByVal ctlParent As Control) As List(Of Control)
         Dim lstControls As New List(Of Control)
         For Each ctl As Control In ctlParent.Controls

@@ -17,13 +17,13 @@ Imports System.Reflection
             Function(frm) TestSupport.Click(frm, "Keep"),
             Function(frm)
                 Dim frmKeep As frmCookiesOptions = CType(frm, frmCookiesOptions)
-                Assert.That(Listed(frmKeep.lvwAvailable), [Is].EqualTo({"user@alpha.example/", "user@beta.example/"}))
-                Assert.That(Listed(frmKeep.lvwSelected), [Is].EqualTo({"old@site/"}))
+                Assert.That(TestSupport.Listed(frmKeep.lvwAvailable), [Is].EqualTo({"user@alpha.example/", "user@beta.example/"}))
+                Assert.That(TestSupport.Listed(frmKeep.lvwSelected), [Is].EqualTo({"old@site/"}))
                 TestSupport.Click(frm, "Select")
                 TestSupport.Click(frm, "Select")
                 frmKeep.lvwSelected.Items(0).Selected = True
                 TestSupport.Click(frm, "Remove")
-                Assert.That(Listed(frmKeep.lvwSelected), [Is].EqualTo({"user@alpha.example/"}))
+                Assert.That(TestSupport.Listed(frmKeep.lvwSelected), [Is].EqualTo({"user@alpha.example/"}))
                 Return TestSupport.Click(frm, "OK")
             End Function,
             Function(frm)
@@ -77,7 +77,7 @@ Imports System.Reflection
         TestSupport.WriteCache("3" & vbTab & "Cookie:" & strLong & vbTab & New String("f"c, 300))
         Dim frm As New frmCookiesOptions
         Assert.That(frm.PopulateCookies, [Is].True)
-        Assert.That(Listed(frm.lvwAvailable), [Is].EqualTo({strLong}))
+        Assert.That(TestSupport.Listed(frm.lvwAvailable), [Is].EqualTo({strLong}))
         frm.Dispose()
     End Sub
 
@@ -122,20 +122,14 @@ Imports System.Reflection
             Assert.That(UpdateAnswer(), [Is].EqualTo("Ki-Washer information"))
             File.WriteAllText(Path.Combine(strFiles, "ki-washerversion.txt"), "99.0,2 MB")
             TestSupport.Drive(AddressOf Common.Main,
-                Function(frm)
-                    CType(frm, frmMain).MnuHelpCheckUpdate.PerformClick()
-                    Return True
-                End Function,
+                AddressOf CheckForUpdates,
                 Function(frm) TestSupport.Click(frm, "Yes"),
                 Function(frm)
                     ' Mono cannot hand the installer to the shell, so the run ends in the error message.
                     Assert.That(frm.Text, [Is].EqualTo("Ki-Washer Error"))
                     Return TestSupport.Click(frm, "OK")
                 End Function,
-                Function(frm)
-                    frm.Close()
-                    Return True
-                End Function)
+                AddressOf TestSupport.CloseWindow)
             Assert.That(File.ReadAllText(Path.Combine(TestSupport.AppFolder, "update", "Ki-Washer.msi")), [Is].EqualTo("installer"))
         Finally
             prcServer.Kill()
@@ -148,19 +142,18 @@ Imports System.Reflection
     Private Shared Function UpdateAnswer() As String
         Dim strCaption As String = ""
         TestSupport.Drive(AddressOf Common.Main,
-            Function(frm)
-                CType(frm, frmMain).MnuHelpCheckUpdate.PerformClick()
-                Return True
-            End Function,
+            AddressOf CheckForUpdates,
             Function(frm)
                 strCaption = frm.Text
                 Return TestSupport.Click(frm, "OK")
             End Function,
-            Function(frm)
-                frm.Close()
-                Return True
-            End Function)
+            AddressOf TestSupport.CloseWindow)
         Return strCaption
+    End Function
+
+    Private Shared Function CheckForUpdates(ByVal frm As Form) As Boolean
+        CType(frm, frmMain).MnuHelpCheckUpdate.PerformClick()
+        Return True
     End Function
 
     Private Shared Function UpdateServer() As String
@@ -169,14 +162,6 @@ Imports System.Reflection
             strFolder = Path.GetDirectoryName(strFolder)
         Loop
         Return Path.Combine(strFolder, "stubs", "update_server.py")
-    End Function
-
-    Private Shared Function Listed(ByVal lvw As ListView) As String()
-        Dim lstItems As New List(Of String)
-        For Each itm As ListViewItem In lvw.Items
-            lstItems.Add(itm.Text)
-        Next
-        Return lstItems.ToArray
     End Function
 
 End Class
