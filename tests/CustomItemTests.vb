@@ -30,7 +30,7 @@
     End Sub
 
     <Test> Public Sub EntryRefusesEachBrokenRule()
-        TestSupport.WriteItem("Taken", {m_Folder}, {})
+        TestSupport.WriteItem("Taken", {m_Folder}, Nothing)
         Registry.CurrentUser.CreateSubKey("Software\cytefenTest").Close()
         Dim frm As New frmCustomEntry
         frm.Mode = "N"c
@@ -116,8 +116,8 @@
     End Sub
 
     <Test> Public Sub DeleteRemovesTheItemAfterYes()
-        TestSupport.WriteItem("Logs", {m_Folder}, {})
-        TestSupport.WriteItem("Kept", {m_Folder}, {})
+        TestSupport.WriteItem("Logs", {m_Folder}, Nothing)
+        TestSupport.WriteItem("Kept", {m_Folder}, Nothing)
         TestSupport.WriteCustom("Logs", "Kept")
         TestSupport.Drive(AddressOf Common.Main,
             Function(frm)

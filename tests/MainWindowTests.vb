@@ -7,8 +7,8 @@
 
     <Test> Public Sub StartShowsTheSavedOptionsAndItems()
         TestSupport.WriteBasic("DocumentHistory,Cookies,TempFiles", "keep.example")
-        TestSupport.WriteItem("Alpha", {"/nowhere"}, {})
-        TestSupport.WriteItem("Beta", {"/nowhere"}, {})
+        TestSupport.WriteItem("Alpha", {"/nowhere"}, Nothing)
+        TestSupport.WriteItem("Beta", {"/nowhere"}, Nothing)
         TestSupport.WriteCustom("Beta")
         File.WriteAllText(TestSupport.ErrorLog, "old")
 
@@ -32,7 +32,7 @@
     End Sub
 
     <Test> Public Sub ChangingAnOptionOrItemTurnsApplyOnUntilUndone()
-        TestSupport.WriteItem("Alpha", {"/nowhere"}, {})
+        TestSupport.WriteItem("Alpha", {"/nowhere"}, Nothing)
         Dim frm As frmMain = ShowMain()
         frm.chkRecycleBin.Checked = True
         Assert.That({frm.btnApply.Enabled, frm.btnRun.Enabled}, [Is].EqualTo({True, False}))
@@ -64,7 +64,7 @@
     End Sub
 
     <Test> Public Sub ApplyWritesTheXmlAndTheStartupValue()
-        TestSupport.WriteItem("Alpha", {"/nowhere"}, {})
+        TestSupport.WriteItem("Alpha", {"/nowhere"}, Nothing)
         Dim frm As frmMain = ShowMain()
         frm.chkIECookies.Checked = True
         Common.SelectedCookies = {"keep.example"}

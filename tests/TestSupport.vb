@@ -69,17 +69,9 @@ Imports System.Runtime.ExceptionServices
         WriteIni("basic.xml", strXml & "</Basic>")
     End Sub
 
-    ''' <summary>A custom item and custom.xml with the checked ones.</summary>
+    ''' <summary>A custom item, written by the program's own writer (Nothing: no entries).</summary>
     Public Shared Sub WriteItem(ByVal strName As String, ByVal arrFolders() As String, ByVal arrRegistry() As String)
-        Dim strXml As String = "<Item><Folders>"
-        For Each strFolder As String In arrFolders
-            strXml &= "<Folder>" & strFolder & "</Folder>"
-        Next
-        strXml &= "</Folders><RegistryEntries>"
-        For Each strEntry As String In arrRegistry
-            strXml &= "<Registry>" & strEntry & "</Registry>"
-        Next
-        WriteIni(strName & ".xml", strXml & "</RegistryEntries></Item>")
+        Call New XmlReadWrite().WriteCustomEntry(strName, arrFolders, arrRegistry)
     End Sub
 
     Public Shared Sub WriteCustom(ByVal ParamArray arrChecked() As String)

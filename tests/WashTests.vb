@@ -18,7 +18,7 @@
         Directory.CreateDirectory(Path.Combine(strJunk, "deep"))
         File.WriteAllText(Path.Combine(strJunk, "deep", "z.txt"), "z")
         TestSupport.WriteItem("Scratch", {strJunk}, {"HKEY_CURRENT_USER\Software\cytefenTest\name"})
-        TestSupport.WriteItem("Unchecked", {TestSupport.AppFolder}, {})
+        TestSupport.WriteItem("Unchecked", {TestSupport.AppFolder}, Nothing)
         TestSupport.WriteCustom("Scratch")
 
         Dim frm As frmAppRun = RunWash(New frmAppRun, "Washing completed successfully")
@@ -43,8 +43,8 @@
 
     <Test> Public Sub AFailingItemIsMarkedAndLogged()
         TestSupport.WriteBasic("")
-        TestSupport.WriteItem("Broken", {}, {"HKEY_CURRENT_USER\NoSubKey"})
-        TestSupport.WriteItem("Fine", {TestSupport.DataFolder("missing")}, {})
+        TestSupport.WriteItem("Broken", Nothing, {"HKEY_CURRENT_USER\NoSubKey"})
+        TestSupport.WriteItem("Fine", {TestSupport.DataFolder("missing")}, Nothing)
         TestSupport.WriteCustom("Broken", "Fine")
 
         TestSupport.Drive(Sub() Call New frmAppRun().ShowDialog(),
