@@ -275,6 +275,7 @@ Result:     If blnChanged = blnTRUE Then
         Dim CheckedCount As Integer = 0                     'Count of checked items. User for array registration.
         Dim intLoop As Integer
         Dim blnTrue As Boolean = True
+        SelectedCustomItems = Nothing
         For intLoop = 0 To Main.lvwCustom.Items.Count - 1               'Loop thru custom option values
             If Main.lvwCustom.Items(intLoop).Checked = blnTrue Then     'and record if any have a checkmark set
                 If CheckedCount = 0 Then

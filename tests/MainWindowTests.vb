@@ -80,8 +80,14 @@
         Assert.That(rgyRun.GetValue("cytefen"), [Is].EqualTo(Application.ExecutablePath & " Auto"))
 
         frm.chkWashOnStartup.Checked = False
+        frm.lvwCustom.Items(0).Checked = False
         frm.btnApply.PerformClick()
         Assert.That(Registry.CurrentUser.OpenSubKey(TestSupport.RunKey).GetValueNames, [Is].Empty)
+        Assert.That(TestSupport.ReadIni("custom.xml"), Does.Not.Contain("<Item>Alpha</Item>"))
+        ' Checked again on the Custom tab after an Apply that saved no item, it is a change again.
+        frm.tbcMain.SelectedTab = frm.tbpCustom
+        frm.lvwCustom.Items(0).Checked = True
+        Assert.That({frm.btnApply.Enabled, frm.btnRun.Enabled}, [Is].EqualTo({True, False}))
         frm.Dispose()
     End Sub
 
