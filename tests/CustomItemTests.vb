@@ -23,8 +23,7 @@
             End Function,
             Function(frm)
                 Assert.That(CType(frm, frmMain).lvwCustom.Items(0).Text, [Is].EqualTo("Logs"))
-                frm.Close()
-                Return True
+                Return TestSupport.CloseWindow(frm)
             End Function)
         Assert.That(TestSupport.ReadIni("Logs.xml"), Does.Contain("<Folder>" & m_Folder & "</Folder>").And.Contain("<Registry />"))
     End Sub
@@ -55,8 +54,7 @@
                 Function(frmTop) TestSupport.Click(frmTop, "No"),
                 Function(frmTop)
                     Assert.That(frm.ErrProvider.GetError(frm.txtValue), [Is].EqualTo("Change the selected folder and try again"))
-                    frm.Close()
-                    Return True
+                    Return TestSupport.CloseWindow(frm)
                 End Function)
         Finally
             Environment.CurrentDirectory = strOldFolder
@@ -130,8 +128,7 @@
             Function(frm) TestSupport.Click(frm, "Yes"),
             Function(frm)
                 Assert.That(CType(frm, frmMain).lvwCustom.Items.Count, [Is].EqualTo(1))
-                frm.Close()
-                Return True
+                Return TestSupport.CloseWindow(frm)
             End Function)
         Assert.That(File.Exists(Path.Combine(TestSupport.IniFolder, "Logs.xml")), [Is].False)
         Assert.That(TestSupport.ReadIni("custom.xml"), Does.Contain("<Item>Kept</Item>").And.Not.Contain("Logs"))
@@ -155,8 +152,7 @@
             End Function,
             Function(frmTop)
                 Assert.That(frm.txtValue.Text, [Is].EqualTo(Environment.GetFolderPath(Environment.SpecialFolder.Personal)))
-                frm.Close()
-                Return True
+                Return TestSupport.CloseWindow(frm)
             End Function)
     End Sub
 
@@ -170,8 +166,7 @@
                 Dim scrScreen As Screen = Screen.FromControl(frm)
                 Assert.That(frm, [Is].TypeOf(Of frmAbout))
                 Assert.That({frm.Left, frm.Top}, [Is].EqualTo({(scrScreen.Bounds.Width - frm.Width) \ 2, (scrScreen.Bounds.Height - frm.Height) \ 2}).Within(1))
-                frm.Close()
-                Return True
+                Return TestSupport.CloseWindow(frm)
             End Function,
             AddressOf TestSupport.CloseWindow)
         Assert.That(File.Exists(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "help", "faq.htm")), [Is].True)

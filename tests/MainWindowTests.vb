@@ -26,8 +26,7 @@
                 frmShown.chkIECookies.Checked = False
                 Assert.That(frmShown.btnKeep.Enabled, [Is].False)
                 frmShown.chkIECookies.Checked = True
-                frm.Close()
-                Return True
+                Return TestSupport.CloseWindow(frm)
             End Function)
     End Sub
 

@@ -37,8 +37,7 @@ Imports System.Reflection
             End Function,
             Function(frm)
                 Assert.That(Common.SelectedCookies, [Is].EqualTo({"user@alpha.example/"}))
-                frm.Close()
-                Return True
+                Return TestSupport.CloseWindow(frm)
             End Function,
             Function(frm) TestSupport.Click(frm, "No"))
     End Sub
@@ -99,8 +98,7 @@ Imports System.Reflection
                 End Function,
                 Function(frmTop)
                     Assert.That(frm.txtValue.Text, [Is].EqualTo(TestSupport.AppFolder))
-                    frm.Close()
-                    Return True
+                    Return TestSupport.CloseWindow(frm)
                 End Function)
         Finally
             Environment.SetEnvironmentVariable("PATH", strPath)
