@@ -27,7 +27,7 @@ Public Class SpecificDirectoryDialog
         Dim lpszTitle As String
         Dim ulFlags As Integer
         Dim lpfnCallback As DelegateCallbackProc
-        Dim lParam As Integer
+        Dim lParam As IntPtr
         Dim iImage As Integer
     End Structure
 
@@ -87,6 +87,7 @@ Public Class SpecificDirectoryDialog
         Dim strTmp As IntPtr
         Dim result As IntPtr
         Dim pBuffer As StringBuilder
+        Dim blnPicked As Boolean
 
         ' This memory must stay allocated until SHBrowseForFolder returns, because the
         ' callback reads it then.
@@ -96,7 +97,7 @@ Public Class SpecificDirectoryDialog
         bi.hWndOwner = ownerHandle
         bi.lpszTitle = Title
         bi.lpfnCallback = New DelegateCallbackProc(AddressOf BrowseCallbackProc)
-        bi.lParam = strInitialDir.ToInt32()
+        bi.lParam = strInitialDir
         bi.ulFlags = CInt(m_BrowseFor)
 
         result = SHBrowseForFolder(bi)
@@ -104,9 +105,10 @@ Public Class SpecificDirectoryDialog
         If Not result.Equals(IntPtr.Zero) Then
             'Write the selected directory to the text box.
             pBuffer = New StringBuilder(MAX_PATH)
-            SHGetPathFromIDList(result, pBuffer)
+            ' An item with no file-system path counts as cancelled.
+            blnPicked = SHGetPathFromIDList(result, pBuffer) <> 0
             ' When the dialog is cancelled, Selected keeps its previous value.
-            m_Selected = pBuffer.ToString()
+            If blnPicked Then m_Selected = pBuffer.ToString()
         End If
         Marshal.FreeHGlobal(strInitialDir)
         Marshal.FreeHGlobal(strTmp)
@@ -114,7 +116,7 @@ Public Class SpecificDirectoryDialog
         ' nothing.
         Marshal.FreeCoTaskMem(result)
 
-        If result.Equals(IntPtr.Zero) Then
+        If Not blnPicked Then
             Return False
         Else
             Return True

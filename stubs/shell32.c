@@ -27,7 +27,7 @@ typedef struct {
     char *lpszTitle;
     int ulFlags;
     browse_callback lpfnCallback;
-    int lParam;
+    intptr_t lParam;
     int iImage;
 } browse_info;
 
@@ -89,8 +89,7 @@ void *SHBrowseForFolder(browse_info *bi)
     pid_t pid;
 
     selection[0] = 0;
-    /* The callback's lParam is an Integer: it can only carry a pointer in a 32-bit process. */
-    if (bi->lpfnCallback && sizeof(void *) == 4)
+    if (bi->lpfnCallback)
         bi->lpfnCallback(1, BFFM_INITIALIZED, 0, (void *)(intptr_t)bi->lParam);
     snprintf(title, sizeof title, "--title=%s", bi->lpszTitle ? bi->lpszTitle : "");
     snprintf(start, sizeof start, "--filename=%s", selection);

@@ -103,7 +103,7 @@ Imports System.Reflection
         Finally
             Environment.SetEnvironmentVariable("PATH", strPath)
         End Try
-        Assert.That(File.ReadAllText(TestSupport.DataFolder("asked")), Does.Contain("--directory --title=Select Folder"))
+        Assert.That(File.ReadAllText(TestSupport.DataFolder("asked")), Does.Contain("--directory --title=Select Folder --filename=" & TestSupport.IniFolder & "/"))
     End Sub
 
     <Test> Public Sub CheckForUpdatesAsksTheUpdateServer()
