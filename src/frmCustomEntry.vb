@@ -202,7 +202,9 @@ Public Class frmCustomEntry
                                     Exit For
                                 End If
                             Next
-                            m_SavedRegEntries(lngX) = Common.GetSelectedHive(Me) & "\" & Me.txtValue.Text
+                            If bFound Then
+                                m_SavedRegEntries(lngX) = Common.GetSelectedHive(Me) & "\" & Me.txtValue.Text
+                            End If
                         End If
 
                         'Update Value
@@ -354,21 +356,21 @@ Public Class frmCustomEntry
             Dim regCurrentKey As Microsoft.Win32.RegistryKey
 
             If Me.rbnClassesRoot.Checked = True Then
-                ' The parent key is opened writable, so only the parent key is tested for
-                ' existence here.
-                regCurrentKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(strParentRegKey, True)
+                ' Only the parent key is tested for existence here, so it is opened
+                ' read-only.
+                regCurrentKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(strParentRegKey)
             End If
             If Me.rbnCurrentUser.Checked = True Then
-                regCurrentKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strParentRegKey, True)
+                regCurrentKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strParentRegKey)
             End If
             If Me.rbnLocalMachine.Checked = True Then
-                regCurrentKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strParentRegKey, True)
+                regCurrentKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strParentRegKey)
             End If
             If Me.rbnUsers.Checked = True Then
-                regCurrentKey = Microsoft.Win32.Registry.Users.OpenSubKey(strParentRegKey, True)
+                regCurrentKey = Microsoft.Win32.Registry.Users.OpenSubKey(strParentRegKey)
             End If
             If Me.rbnCurrentConfig.Checked = True Then
-                regCurrentKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(strParentRegKey, True)
+                regCurrentKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(strParentRegKey)
             End If
 
             ' OpenSubKey returns Nothing when the parent key does not exist.
@@ -376,6 +378,7 @@ Public Class frmCustomEntry
                 SetError(Me.txtValue, Errctrl, "The registry entry does not exist. Please check and try again")
                 Exit Sub
             End If
+            regCurrentKey.Close()
 
         End If
 

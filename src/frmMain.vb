@@ -332,6 +332,10 @@ Public Class frmMain
             UpdateSavedBasicData(Me)
             UpdateSavedCustomData(Me)
 
+            ' Toggle Button status
+            btnApply.Enabled = False
+            btnRun.Enabled = True
+
         Catch Ex As Exception
             MessageBox.Show("Error occured while applying the changes. Could not update record.", _
                     "Ki-Washer Error", MessageBoxButtons.OK, MessageBoxIcon.None)
@@ -341,10 +345,6 @@ Public Class frmMain
             utility = Nothing
 
         End Try
-
-        ' Toggle Button status
-        btnApply.Enabled = False
-        btnRun.Enabled = True
     End Sub
 
 

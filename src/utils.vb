@@ -44,7 +44,11 @@ Public Class utils
             Catch oEx As Exception
                 ' Si almacenó el valor original del atributo del archivo
                 ' Restaura el valor original en la carpeta
-                fiTmp.Attributes = bytAttributes
+                Try
+                    fiTmp.Attributes = bytAttributes
+                Catch oExRestore As Exception
+                    ' The attributes cannot be changed, so there is nothing to restore.
+                End Try
             End Try
         Else
             Dim bytTmpAttributes As FileAttributes
@@ -72,7 +76,11 @@ Public Class utils
                     RaiseEvent DisplayDetails(strTmp.Name)
                 Catch oEx As Exception
                     ' Si se borra el directorio verifica sus atributos originales
-                    strTmp.Attributes = bytTmpAttributes
+                    Try
+                        strTmp.Attributes = bytTmpAttributes
+                    Catch oExRestore As Exception
+                        ' The attributes cannot be changed, so there is nothing to restore.
+                    End Try
                 End Try
             Next
 
@@ -92,7 +100,11 @@ Public Class utils
                 Catch oEx As Exception
                     ' Si almacenó el valor original del atributo del archivo
                     ' Restaura el valor original en la carpeta
-                    fl.Attributes = bytAttributes
+                    Try
+                        fl.Attributes = bytAttributes
+                    Catch oExRestore As Exception
+                        ' The attributes cannot be changed, so there is nothing to restore.
+                    End Try
                 End Try
             Next
         End If
@@ -132,7 +144,11 @@ Public Class utils
                 RaiseEvent DisplayDetails(strTmp.Name)
             Catch oEx As Exception
                 ' Si se borra el directorio verifica sus atributos originales
-                strTmp.Attributes = bytTmpAttributes
+                Try
+                    strTmp.Attributes = bytTmpAttributes
+                Catch oExRestore As Exception
+                    ' The attributes cannot be changed, so there is nothing to restore.
+                End Try
             End Try
         Next
         ' Borra los archivos del folder
@@ -157,7 +173,11 @@ Public Class utils
             Catch oEx As Exception
                 ' Si almacenó el valor original del atributo del archivo
                 ' Restaura el valor original en la carpeta
-                fl.Attributes = bytAttributes
+                Try
+                    fl.Attributes = bytAttributes
+                Catch oExRestore As Exception
+                    ' The attributes cannot be changed, so there is nothing to restore.
+                End Try
             End Try
         Next
         '' Ver si se restauran los atributos...
@@ -245,6 +265,7 @@ Public Class utils
                     ' No borra los que están protegidos
                 End Try
             End If
+            rgyKey.Close()
 
         End If
     End Sub
@@ -291,6 +312,7 @@ Public Class utils
                 ' product name.
                 rgyValue.SetValue(strName, strPath)
             End If
+            rgyValue.Close()
         End If
     End Sub
 
@@ -307,8 +329,8 @@ Public Class utils
         ' Get info about the current screen size. 
         ScreenSize = System.Windows.Forms.Screen.FromControl(frm)
         ' Center the form within the current screen. 
-        frm.Left = Convert.ToInt32((ScreenSize.Bounds.Width - frm.Width) / 2)
-        frm.Top = Convert.ToInt32((ScreenSize.Bounds.Height - frm.Height) / 2)
+        frm.Left = ScreenSize.Bounds.Left + Convert.ToInt32((ScreenSize.Bounds.Width - frm.Width) / 2)
+        frm.Top = ScreenSize.Bounds.Top + Convert.ToInt32((ScreenSize.Bounds.Height - frm.Height) / 2)
     End Sub
 #End Region
 
