@@ -63,48 +63,51 @@ Public Class XmlReadWrite
         ' No external DTDs or entities are fetched while reading.
         xmlIn.XmlResolver = Nothing
 
-        Do While xmlIn.Read
-            ' Lower-casing makes element name matching case-insensitive.
-            strValue = xmlIn.Name.ToLower
-            If strValue = "documenthistory" Then
-                ' The "True"/"False" attribute text is converted implicitly to Boolean.
-                main.chkDocumentHistory.Checked = xmlIn.GetAttribute("Selected")
-            ElseIf strValue = "cookies" Then  'cookies
-                ' When cookies are selected, Cookies has children and a closing tag that also
-                ' matches this name. The start-element check stops that closing tag from setting
-                ' the checkbox again.
-                If xmlIn.IsStartElement Then
-                    main.chkIECookies.Checked = xmlIn.GetAttribute("Selected")
-                End If
-            ElseIf strValue = "exclude" Then
-                ' Exclude is only read while chkIECookies is checked, so the Cookies element must
-                ' come before its Exclude children, as WriteBasicXml writes them.
-                If main.chkIECookies.Checked = bUsed Then
-                    ' The first Exclude replaces whatever SelectedCookies held before. Later ones
-                    ' grow the array by one, keeping earlier values.
-                    If i = 0 Then
-                        ReDim SelectedCookies(i)
-                    Else
-                        ReDim Preserve SelectedCookies(i)
+        Try
+            Do While xmlIn.Read
+                ' Lower-casing makes element name matching case-insensitive.
+                strValue = xmlIn.Name.ToLower
+                If strValue = "documenthistory" Then
+                    ' The "True"/"False" attribute text is converted implicitly to Boolean.
+                    main.chkDocumentHistory.Checked = xmlIn.GetAttribute("Selected")
+                ElseIf strValue = "cookies" Then  'cookies
+                    ' When cookies are selected, Cookies has children and a closing tag that also
+                    ' matches this name. The start-element check stops that closing tag from setting
+                    ' the checkbox again.
+                    If xmlIn.IsStartElement Then
+                        main.chkIECookies.Checked = xmlIn.GetAttribute("Selected")
                     End If
-                    SelectedCookies(i) = xmlIn.ReadString
-                    i += 1
+                ElseIf strValue = "exclude" Then
+                    ' Exclude is only read while chkIECookies is checked, so the Cookies element must
+                    ' come before its Exclude children, as WriteBasicXml writes them.
+                    If main.chkIECookies.Checked = bUsed Then
+                        ' The first Exclude replaces whatever SelectedCookies held before. Later ones
+                        ' grow the array by one, keeping earlier values.
+                        If i = 0 Then
+                            ReDim SelectedCookies(i)
+                        Else
+                            ReDim Preserve SelectedCookies(i)
+                        End If
+                        SelectedCookies(i) = xmlIn.ReadString
+                        i += 1
+                    End If
+                ElseIf strValue = "ietempfiles" Then
+                    main.chkIETempFiles.Checked = xmlIn.GetAttribute("Selected")
+                ElseIf strValue = "ieautocomplete" Then
+                    main.chkIEAutoComplete.Checked = xmlIn.GetAttribute("Selected")
+                ElseIf strValue = "recyclebin" Then
+                    main.chkRecycleBin.Checked = xmlIn.GetAttribute("Selected")
+                ElseIf strValue = "runhistory" Then
+                    main.chkRunHistory.Checked = xmlIn.GetAttribute("Selected")
+                ElseIf strValue = "tempfiles" Then
+                    main.chkTemporaryFiles.Checked = xmlIn.GetAttribute("Selected")
+                ElseIf strValue = "washonstartup" Then
+                    main.chkWashOnStartup.Checked = xmlIn.GetAttribute("Selected")
                 End If
-            ElseIf strValue = "ietempfiles" Then
-                main.chkIETempFiles.Checked = xmlIn.GetAttribute("Selected")
-            ElseIf strValue = "ieautocomplete" Then
-                main.chkIEAutoComplete.Checked = xmlIn.GetAttribute("Selected")
-            ElseIf strValue = "recyclebin" Then
-                main.chkRecycleBin.Checked = xmlIn.GetAttribute("Selected")
-            ElseIf strValue = "runhistory" Then
-                main.chkRunHistory.Checked = xmlIn.GetAttribute("Selected")
-            ElseIf strValue = "tempfiles" Then
-                main.chkTemporaryFiles.Checked = xmlIn.GetAttribute("Selected")
-            ElseIf strValue = "washonstartup" Then
-                main.chkWashOnStartup.Checked = xmlIn.GetAttribute("Selected")
-            End If
-        Loop
-        xmlIn.Close()
+            Loop
+        Finally
+            xmlIn.Close()
+        End Try
         xmlIn = Nothing
     End Sub
     'Save the items in the "custom cleaning list"
@@ -246,27 +249,30 @@ Public Class XmlReadWrite
         xmlIn.WhitespaceHandling = Xml.WhitespaceHandling.None
         xmlIn.XmlResolver = Nothing
 
-        Do While xmlIn.Read
-            strValue = xmlIn.Name.ToLower
-            If strValue = "folder" Then
-                ' Empty placeholder elements are skipped, so they add no entry.
-                If Not xmlIn.IsEmptyElement Then
-                    ' Each value fills the last slot and then grows the array by one, so the array
-                    ' always ends with one unused slot. Example: starting at Folders(0), two
-                    ' folders leave three slots with the last one Nothing. Both arrays must
-                    ' already be allocated, or UBound fails.
-                    Folders(UBound(Folders)) = xmlIn.ReadString
-                    ReDim Preserve Folders(UBound(Folders) + 1)
+        Try
+            Do While xmlIn.Read
+                strValue = xmlIn.Name.ToLower
+                If strValue = "folder" Then
+                    ' Empty placeholder elements are skipped, so they add no entry.
+                    If Not xmlIn.IsEmptyElement Then
+                        ' Each value fills the last slot and then grows the array by one, so the array
+                        ' always ends with one unused slot. Example: starting at Folders(0), two
+                        ' folders leave three slots with the last one Nothing. Both arrays must
+                        ' already be allocated, or UBound fails.
+                        Folders(UBound(Folders)) = xmlIn.ReadString
+                        ReDim Preserve Folders(UBound(Folders) + 1)
+                    End If
+                ElseIf strValue = "registry" Then
+                    If Not xmlIn.IsEmptyElement Then
+                        RegEntries(UBound(RegEntries)) = xmlIn.ReadString
+                        ReDim Preserve RegEntries(UBound(RegEntries) + 1)
+                    End If
                 End If
-            ElseIf strValue = "registry" Then
-                If Not xmlIn.IsEmptyElement Then
-                    RegEntries(UBound(RegEntries)) = xmlIn.ReadString
-                    ReDim Preserve RegEntries(UBound(RegEntries) + 1)
-                End If
-            End If
-        Loop
+            Loop
 
-        xmlIn.Close()
+        Finally
+            xmlIn.Close()
+        End Try
         xmlIn = Nothing
       End Sub
     Public Sub ReadCustomXml(ByRef main As frmMain)
@@ -281,23 +287,26 @@ Public Class XmlReadWrite
         xmlIn.WhitespaceHandling = Xml.WhitespaceHandling.None
         xmlIn.XmlResolver = Nothing
 
-        Do While xmlIn.Read
-            strValue = xmlIn.Name.ToLower
-            ' Empty Item placeholders are skipped. Names with no matching list item are ignored,
-            ' and only the first matching item is checked.
-            If strValue = "item" And Not xmlIn.IsEmptyElement Then
-                strItem = xmlIn.ReadString
-                For i = 0 To main.lvwCustom.Items.Count - 1
-                    If main.lvwCustom.Items.Item(i).Text = strItem Then
-                        main.lvwCustom.Items.Item(i).Checked = True
-                        Exit For
-                    End If
+        Try
+            Do While xmlIn.Read
+                strValue = xmlIn.Name.ToLower
+                ' Empty Item placeholders are skipped. Names with no matching list item are ignored,
+                ' and only the first matching item is checked.
+                If strValue = "item" And Not xmlIn.IsEmptyElement Then
+                    strItem = xmlIn.ReadString
+                    For i = 0 To main.lvwCustom.Items.Count - 1
+                        If main.lvwCustom.Items.Item(i).Text = strItem Then
+                            main.lvwCustom.Items.Item(i).Checked = True
+                            Exit For
+                        End If
 
-                Next
-            End If
-        Loop
+                    Next
+                End If
+            Loop
 
-        xmlIn.Close()
+        Finally
+            xmlIn.Close()
+        End Try
         xmlIn = Nothing
     End Sub
     Public Sub WriteCustomXml(ByRef main As frmMain)
@@ -341,24 +350,27 @@ Public Class XmlReadWrite
         xmlIn.WhitespaceHandling = Xml.WhitespaceHandling.None
         xmlIn.XmlResolver = Nothing
 
-        Do While xmlIn.Read
-            strValue = xmlIn.Name.ToLower
-            ' Exclude values are read whether or not Cookies is selected. WriteBasicXml only
-            ' writes them when it is.
-            If strValue = "exclude" Then
-                ' arrCookies is left unchanged when the file is missing or has no Exclude
-                ' elements.
-                If i = 0 Then
-                    ReDim arrCookies(i)
-                Else
-                    ReDim Preserve arrCookies(i)
+        Try
+            Do While xmlIn.Read
+                strValue = xmlIn.Name.ToLower
+                ' Exclude values are read whether or not Cookies is selected. WriteBasicXml only
+                ' writes them when it is.
+                If strValue = "exclude" Then
+                    ' arrCookies is left unchanged when the file is missing or has no Exclude
+                    ' elements.
+                    If i = 0 Then
+                        ReDim arrCookies(i)
+                    Else
+                        ReDim Preserve arrCookies(i)
+                    End If
+                    ' Each kept name gets a prefix, e.g. Exclude "x" becomes "Cookie:x".
+                    arrCookies(i) = "Cookie:" & xmlIn.ReadString
+                    i += 1
                 End If
-                ' Each kept name gets a prefix, e.g. Exclude "x" becomes "Cookie:x".
-                arrCookies(i) = "Cookie:" & xmlIn.ReadString
-                i += 1
-            End If
-        Loop
-        xmlIn.Close()
+            Loop
+        Finally
+            xmlIn.Close()
+        End Try
         xmlIn = Nothing
     End Sub
 

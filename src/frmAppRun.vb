@@ -93,9 +93,9 @@ Public Class frmAppRun
         Dim blnSelected As Boolean = True
         Dim errReadingXml As Exception, errDocumentHistory As Exception, errCookie As Exception, errIETempFiles As Exception
         Dim errIEAutoComplete As Exception, errRecycleBin As Exception, errRunHistory As Exception, errTempFiles As Exception
-        ' Any exception outside the per-item Try blocks ends the rest of this pass. It is not
-        ' logged and does not set m_blnError. This includes a malformed file or a Selected
-        ' attribute that CBool cannot convert.
+        ' Any exception outside the per-item Try blocks ends the rest of this pass. It is
+        ' logged and sets m_blnError. This includes a malformed file or a Selected attribute
+        ' that CBool cannot convert.
         Try
             ' Dir returns an empty string when basic.xml is missing. Exit Try goes straight to
             ' Finally, where xmlrItems is still Nothing and is not closed.
@@ -221,6 +221,9 @@ Public Class frmAppRun
                 End Select
             Loop
         Catch errReadingXml
+            m_blnError = True
+            WriteErrorLog("Source : basic.xml")
+            WriteErrorLog("Error  : " & errReadingXml.Message)
         Finally
             If Not xmlrItems Is Nothing Then
                 xmlrItems.Close()
@@ -268,6 +271,10 @@ Public Class frmAppRun
                 End If
             Loop
         Catch errReadingXml
+            m_blnError = True
+            WriteErrorLog("Source : custom.xml")
+            WriteErrorLog("Error  : " & errReadingXml.Message)
+            SetCustomErrMsg(washError, lblCustomItems, "custom.xml")
         Finally
             lblCustomItems.Text = "Custom Items"
             SetMsg(washCurrent, lblCustomItems, "")

@@ -70,8 +70,9 @@ Public Class frmCookiesOptions
             ' Discards edits by reloading the last confirmed selection.
             lvwSelected.Items.Clear()           'Clear listview to maintain state from the common.vb variable...
             If Not Common.SelectedCookies Is Nothing Then
+                ' The single "" that OK leaves for an empty selection is no cookie.
                 For intLoop = 0 To UBound(Common.SelectedCookies)
-                    lvwSelected.Items.Add(Common.SelectedCookies(intLoop))
+                    If Common.SelectedCookies(intLoop) <> "" Then lvwSelected.Items.Add(Common.SelectedCookies(intLoop))
                 Next
             End If
         Catch ex As Exception
@@ -122,7 +123,7 @@ Public Class frmCookiesOptions
         If Not Common.SelectedCookies Is Nothing Then               'Count > 1 comparision depreciated for V2 of the cookie config.
             'i.e. if atleast 1 item has been selected..
             For intLoop = 0 To UBound(Common.SelectedCookies)
-                lvwSelected.Items.Add(Common.SelectedCookies(intLoop))
+                If Common.SelectedCookies(intLoop) <> "" Then lvwSelected.Items.Add(Common.SelectedCookies(intLoop))
             Next
         End If
         Return True
