@@ -44,11 +44,7 @@ Public Class utils
             Catch oEx As Exception
                 ' Si almacenó el valor original del atributo del archivo
                 ' Restaura el valor original en la carpeta
-                Try
-                    fiTmp.Attributes = bytAttributes
-                Catch oExRestore As Exception
-                    ' The attributes cannot be changed, so there is nothing to restore.
-                End Try
+                RestoreAttributes(fiTmp, bytAttributes)
             End Try
         Else
             Dim bytTmpAttributes As FileAttributes
@@ -76,11 +72,7 @@ Public Class utils
                     RaiseEvent DisplayDetails(strTmp.Name)
                 Catch oEx As Exception
                     ' Si se borra el directorio verifica sus atributos originales
-                    Try
-                        strTmp.Attributes = bytTmpAttributes
-                    Catch oExRestore As Exception
-                        ' The attributes cannot be changed, so there is nothing to restore.
-                    End Try
+                    RestoreAttributes(strTmp, bytTmpAttributes)
                 End Try
             Next
 
@@ -100,11 +92,7 @@ Public Class utils
                 Catch oEx As Exception
                     ' Si almacenó el valor original del atributo del archivo
                     ' Restaura el valor original en la carpeta
-                    Try
-                        fl.Attributes = bytAttributes
-                    Catch oExRestore As Exception
-                        ' The attributes cannot be changed, so there is nothing to restore.
-                    End Try
+                    RestoreAttributes(fl, bytAttributes)
                 End Try
             Next
         End If
@@ -144,11 +132,7 @@ Public Class utils
                 RaiseEvent DisplayDetails(strTmp.Name)
             Catch oEx As Exception
                 ' Si se borra el directorio verifica sus atributos originales
-                Try
-                    strTmp.Attributes = bytTmpAttributes
-                Catch oExRestore As Exception
-                    ' The attributes cannot be changed, so there is nothing to restore.
-                End Try
+                RestoreAttributes(strTmp, bytTmpAttributes)
             End Try
         Next
         ' Borra los archivos del folder
@@ -173,15 +157,20 @@ Public Class utils
             Catch oEx As Exception
                 ' Si almacenó el valor original del atributo del archivo
                 ' Restaura el valor original en la carpeta
-                Try
-                    fl.Attributes = bytAttributes
-                Catch oExRestore As Exception
-                    ' The attributes cannot be changed, so there is nothing to restore.
-                End Try
+                RestoreAttributes(fl, bytAttributes)
             End Try
         Next
         '' Ver si se restauran los atributos...
         dirInfo.Attributes = DirAttr
+    End Sub
+
+    ' Puts back the attributes saved before a failed delete. When they cannot be changed
+    ' either, there is nothing to restore and the wash goes on.
+    Private Sub RestoreAttributes(ByVal fsiEntry As FileSystemInfo, ByVal bytAttributes As FileAttributes)
+        Try
+            fsiEntry.Attributes = bytAttributes
+        Catch oEx As Exception
+        End Try
     End Sub
 #End Region
 

@@ -90,7 +90,7 @@ void *SHBrowseForFolder(browse_info *bi)
 
     selection[0] = 0;
     if (bi->lpfnCallback)
-        bi->lpfnCallback(1, BFFM_INITIALIZED, 0, (void *)(intptr_t)bi->lParam);
+        bi->lpfnCallback(1, BFFM_INITIALIZED, 0, (void *)bi->lParam);
     snprintf(title, sizeof title, "--title=%s", bi->lpszTitle ? bi->lpszTitle : "");
     snprintf(start, sizeof start, "--filename=%s", selection);
     if (pipe(pipefd) != 0) return NULL;
