@@ -28,7 +28,6 @@ Module Common
     ''' </summary>
     <STAThread()> _
     Public Sub Main()
-        Dim blnTrue As Boolean = True
         Dim arrArgs() As String = GetCommandLineArgs()
         Dim frmCustomRun As frmAppRun
         Dim MainForm As New frmMain()
@@ -53,7 +52,7 @@ Module Common
             ' snapshot matches what was loaded and Apply starts disabled.
             xmlIO.ReadBasicXml(MainForm)        'Read from the xml and update the main form's checkboxes
             'enable or disable Configure buttons depending on the state of the corresp. options e.g. IECOokie
-            If MainForm.chkIECookies.Checked = blnTrue Then
+            If MainForm.chkIECookies.Checked Then
                 MainForm.btnKeep.Enabled = True
             Else
                 MainForm.btnKeep.Enabled = False
@@ -120,28 +119,26 @@ Module Common
     ''' Nothing happens while the form is hidden.
     ''' </summary>
     Public Sub ToggleApplyBtn(ByRef Main As frmMain)           'Function to check if any value has been changed
-        Dim blnTRUE As Boolean = True
-        Dim blnFALSE As Boolean = False
-        Dim blnChanged As Boolean = blnFALSE
-        If Main.Visible = blnTRUE Then
+        Dim blnChanged As Boolean = False
+        If Main.Visible Then
             If Main.chkDocumentHistory.Checked <> SavedData.DocHistory Then
                 'Base Option: DocumentHistory is changed
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkIECookies.Checked <> SavedData.Cookies Then
                 'Base option: Internet cookie is changed
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkIETempFiles.Checked <> SavedData.IETempFiles Then
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkIEAutoComplete.Checked <> SavedData.IEAutoComplete Then
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkRecycleBin.Checked <> SavedData.RecycleBin Then
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkRunHistory.Checked <> SavedData.RunHistory Then
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkTemporaryFiles.Checked <> SavedData.TempFiles Then
-                blnChanged = blnTRUE
+                blnChanged = True
             ElseIf Main.chkWashOnStartup.Checked <> SavedData.WashOnStartup Then
-                blnChanged = blnTRUE
+                blnChanged = True
             Else        'Check if any Base option selected
                 Dim InitialLoop As Integer
                 Dim IbasicLoop As Integer
@@ -154,19 +151,19 @@ Module Common
                 ' {a,b} finds every entry, but the bounds 0 and 1 differ, so it is changed.
                 If Not SelectedCookies Is Nothing And Not SavedData.SelectedCookies Is Nothing Then
                     For IbasicLoop = 0 To UBound(SelectedCookies)
-                        InitialFound = blnFALSE        'flag variable starts with false, reinitialized every iter.
+                        InitialFound = False        'flag variable starts with false, reinitialized every iter.
                         For InitialLoop = 0 To UBound(SavedData.SelectedCookies)
                             If SelectedCookies(IbasicLoop) = SavedData.SelectedCookies(InitialLoop) Then
-                                InitialFound = blnTRUE : Exit For 'Since an item found, no point in scanning through if already found
+                                InitialFound = True : Exit For 'Since an item found, no point in scanning through if already found
                             End If
                         Next InitialLoop
-                        If InitialFound = blnFALSE Then  'if an Item is present in Selected but not present in savedData
-                            blnChanged = blnTRUE
+                        If Not InitialFound Then  'if an Item is present in Selected but not present in savedData
+                            blnChanged = True
                             GoTo Result
                         End If
                     Next IbasicLoop
                     If UBound(SelectedCookies) <> UBound(SavedData.SelectedCookies) Then
-                        blnChanged = blnTRUE : GoTo Result
+                        blnChanged = True : GoTo Result
                     End If
 
                 End If
@@ -174,38 +171,38 @@ Module Common
                 ' first entry is non-blank. A single "" element, as cmdOK_Click leaves for an
                 ' empty selection, equals no cookies.
                 If SelectedCookies Is Nothing AndAlso Not SavedData.SelectedCookies Is Nothing AndAlso Trim(SavedData.SelectedCookies(0)).Length > 0 Then
-                    blnChanged = blnTRUE
+                    blnChanged = True
                 ElseIf Not SelectedCookies Is Nothing AndAlso SavedData.SelectedCookies Is Nothing AndAlso Trim(SelectedCookies(0)).Length > 0 Then
-                    blnChanged = blnTRUE
+                    blnChanged = True
                 Else        'Check if any Custom option changed
-                    CustomFound = blnFALSE
+                    CustomFound = False
                     ' Custom items are compared only while tbpCustom is not visible.
                     If Not Main.tbpCustom.Visible Then
                         If Not SelectedCustomItems Is Nothing Then
                             For ItemLoop = 0 To Main.lvwCustom.Items.Count - 1
-                                CustomFound = blnFALSE
+                                CustomFound = False
                                 For CustomLoop = 0 To UBound(SelectedCustomItems)
                                     If Main.lvwCustom.Items(ItemLoop).Text = SelectedCustomItems(CustomLoop) Then
-                                        CustomFound = blnTRUE : Exit For
+                                        CustomFound = True : Exit For
                                     End If
                                 Next CustomLoop
                                 ' An item changes if it was saved as checked and is now unchecked,
                                 ' or was not saved and is now checked.
-                                If CustomFound = blnTRUE Then
+                                If CustomFound Then
                                     If Not Main.lvwCustom.Items(ItemLoop).Checked Then
-                                        blnChanged = blnTRUE : Exit For
+                                        blnChanged = True : Exit For
                                     End If
-                                ElseIf Main.lvwCustom.Items(ItemLoop).Checked = blnTRUE Then
-                                    blnChanged = blnTRUE : Exit For
+                                ElseIf Main.lvwCustom.Items(ItemLoop).Checked Then
+                                    blnChanged = True : Exit For
                                 End If
                             Next ItemLoop
                         ElseIf Main.lvwCustom.CheckedItems.Count > 0 Then
-                            blnChanged = blnTRUE
+                            blnChanged = True
                         End If
                     End If
                 End If
             End If
-Result:     If blnChanged = blnTRUE Then
+Result:     If blnChanged Then
                 Main.btnApply.Enabled = True : Main.btnRun.Enabled = False
             Else
                 Main.btnApply.Enabled = False : Main.btnRun.Enabled = True
@@ -241,16 +238,15 @@ Result:     If blnChanged = blnTRUE Then
     ''' </summary>
     Public Function GetSelectedHive(ByRef frm As frmCustomEntry) As String      'Function to return the selected Hive of the 
         'radio button control in the Custom Entry form.
-        Dim blnTRUE As Boolean = True
-        If frm.rbnClassesRoot.Checked = blnTRUE Then
+        If frm.rbnClassesRoot.Checked Then
             Return Trim(frm.rbnClassesRoot.Text)
-        ElseIf frm.rbnCurrentConfig.Checked = blnTRUE Then
+        ElseIf frm.rbnCurrentConfig.Checked Then
             Return Trim(frm.rbnCurrentConfig.Text)
-        ElseIf frm.rbnCurrentUser.Checked = blnTRUE Then
+        ElseIf frm.rbnCurrentUser.Checked Then
             Return Trim(frm.rbnCurrentUser.Text)
-        ElseIf frm.rbnLocalMachine.Checked = blnTRUE Then
+        ElseIf frm.rbnLocalMachine.Checked Then
             Return Trim(frm.rbnLocalMachine.Text)
-        ElseIf frm.rbnUsers.Checked = blnTRUE Then
+        ElseIf frm.rbnUsers.Checked Then
             Return Trim(frm.rbnUsers.Text)
         End If
     End Function
@@ -274,10 +270,9 @@ Result:     If blnChanged = blnTRUE Then
     Public Sub UpdateSavedCustomData(ByRef Main As frmMain)   'Sub to update Custom Option values for changes to be monitored..
         Dim CheckedCount As Integer = 0                     'Count of checked items. User for array registration.
         Dim intLoop As Integer
-        Dim blnTrue As Boolean = True
         SelectedCustomItems = Nothing
         For intLoop = 0 To Main.lvwCustom.Items.Count - 1               'Loop thru custom option values
-            If Main.lvwCustom.Items(intLoop).Checked = blnTrue Then     'and record if any have a checkmark set
+            If Main.lvwCustom.Items(intLoop).Checked Then     'and record if any have a checkmark set
                 If CheckedCount = 0 Then
                     ReDim SelectedCustomItems(CheckedCount)
                 Else
@@ -293,12 +288,7 @@ Result:     If blnChanged = blnTRUE Then
     ''' Splits on single spaces, so consecutive spaces produce empty elements.
     ''' </summary>
     Public Function GetCommandLineArgs() As String()        ' Function to read the Command Line arguments.
-        Dim arrArgs() As String
-        Dim strTemp As String
-        Dim strCmdLine As String = " "
-        strTemp = Command()
-        arrArgs = strTemp.Split(strCmdLine.ToCharArray)
-        Return arrArgs
+        Return Command().Split(" "c)
     End Function
 
     Public Sub WriteErrorLog(ByVal strError As String)      'Sub to write error to log

@@ -1,7 +1,6 @@
 Public Class XmlReadWrite
 
     Public Sub WriteBasicXml(ByRef main As frmMain)
-        Dim bUsed As Boolean = True
         ' A Nothing encoding writes UTF-8 and omits the encoding declaration. An existing file is
         ' overwritten.
         Dim xmlOut As New Xml.XmlTextWriter(xmlPath & "\basic.xml", Nothing)
@@ -12,7 +11,7 @@ Public Class XmlReadWrite
         xmlOut.WriteStartDocument(True)
         xmlOut.WriteStartElement("Basic")
         WriteSubElementWithAttribute(xmlOut, "DocumentHistory", "Selected", main.chkDocumentHistory.Checked.ToString)
-        If main.chkIECookies.Checked = bUsed Then    'cookies
+        If main.chkIECookies.Checked Then    'cookies
             xmlOut.WriteStartElement("Cookies")
             xmlOut.WriteAttributeString("Selected", "True")
             Dim i As Integer
@@ -48,7 +47,6 @@ Public Class XmlReadWrite
         objXmlTextWriter.WriteEndElement()
     End Sub
     Public Sub ReadBasicXml(ByRef main As frmMain)
-        Dim bUsed As Boolean = True
         Dim strValue As String
         Dim xmlIn As Xml.XmlTextReader
         Dim i As Integer
@@ -80,7 +78,7 @@ Public Class XmlReadWrite
                 ElseIf strValue = "exclude" Then
                     ' Exclude is only read while chkIECookies is checked, so the Cookies element must
                     ' come before its Exclude children, as WriteBasicXml writes them.
-                    If main.chkIECookies.Checked = bUsed Then
+                    If main.chkIECookies.Checked Then
                         ' The first Exclude replaces whatever SelectedCookies held before. Later ones
                         ' grow the array by one, keeping earlier values.
                         If i = 0 Then
@@ -112,7 +110,6 @@ Public Class XmlReadWrite
     End Sub
     'Save the items in the "custom cleaning list"
     Public Sub WriteCustomEntry(ByRef main As frmCustomEntry)
-        Dim bUsed As Boolean = True
         ' The file is named after the trimmed item name, so the item name must be valid in a file
         ' name.
         Dim xmlOut As New Xml.XmlTextWriter(xmlPath & "\" & Trim(main.txtName.Text) & ".xml", Nothing)
@@ -123,7 +120,7 @@ Public Class XmlReadWrite
         xmlOut.WriteStartElement("Item")
         'folders
         xmlOut.WriteStartElement("Folders")
-        If main.rbnFolder.Checked = bUsed Then
+        If main.rbnFolder.Checked Then
             xmlOut.WriteElementString("Folder", main.txtValue.Text)
         Else
             xmlOut.WriteElementString("Folder", "")
@@ -133,7 +130,7 @@ Public Class XmlReadWrite
         'registries
         xmlOut.WriteStartElement("RegistryEntries")
 
-        If main.rbnRegistry.Checked = bUsed Then
+        If main.rbnRegistry.Checked Then
             ' Stored as the selected hive, a backslash, then the key text.
             xmlOut.WriteElementString("Registry", GetSelectedHive(main) & "\" & main.txtValue.Text)
         Else
@@ -147,7 +144,6 @@ Public Class XmlReadWrite
     End Sub
     Public Sub WriteCustomEntry(ByRef main As frmCustomEntry, ByVal strFolders() As String, ByVal strRegEntries() As String)
         Dim i As Integer
-        Dim bUsed As Boolean = True
         Dim xmlOut As New Xml.XmlTextWriter(xmlPath & "\" & Trim(main.txtName.Text) & ".xml", Nothing)
 
         FormatXml(xmlOut)
@@ -166,7 +162,7 @@ Public Class XmlReadWrite
 
         ' Stored folders are written first, then the value being entered. The placeholder is
         ' written only when there are neither.
-        If main.rbnFolder.Checked = bUsed Then
+        If main.rbnFolder.Checked Then
             xmlOut.WriteElementString("Folder", main.txtValue.Text)
         ElseIf strFolders(0) = "" Then
             xmlOut.WriteElementString("Folder", "")
@@ -185,7 +181,7 @@ Public Class XmlReadWrite
 
         ' Stored registry entries come first, then the new hive\key entry. The placeholder is
         ' written only when there are none.
-        If main.rbnRegistry.Checked = bUsed Then
+        If main.rbnRegistry.Checked Then
             xmlOut.WriteElementString("Registry", GetSelectedHive(main) & "\" & main.txtValue.Text)
         ElseIf strRegEntries(0) = "" Then
             xmlOut.WriteElementString("Registry", "")
@@ -310,7 +306,6 @@ Public Class XmlReadWrite
         xmlIn = Nothing
     End Sub
     Public Sub WriteCustomXml(ByRef main As frmMain)
-        Dim bUsed As Boolean = True
         Dim blnItem As Boolean
         Dim i As Integer
 
@@ -323,7 +318,7 @@ Public Class XmlReadWrite
 
         With main.lvwCustom
             For i = 0 To .Items.Count - 1
-                If .Items.Item(i).Checked = bUsed Then  'item is checked
+                If .Items.Item(i).Checked Then  'item is checked
                     xmlOut.WriteElementString("Item", .Items.Item(i).Text)
                     blnItem = True
                 End If

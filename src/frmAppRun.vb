@@ -90,7 +90,6 @@ Public Class frmAppRun
     Private Sub RunBasicWash()
         Dim xmlrItems As XmlTextReader
         Dim strName As String
-        Dim blnSelected As Boolean = True
         Dim errReadingXml As Exception, errDocumentHistory As Exception, errCookie As Exception, errIETempFiles As Exception
         Dim errIEAutoComplete As Exception, errRecycleBin As Exception, errRunHistory As Exception, errTempFiles As Exception
         ' Any exception outside the per-item Try blocks ends the rest of this pass. It is
@@ -106,8 +105,7 @@ Public Class frmAppRun
                 strName = xmlrItems.Name.ToLower
                 Select Case strName
                     Case "documenthistory"
-                        ' blnSelected is always True, so this test means "Selected is true".
-                        If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                        If CBool(xmlrItems.GetAttribute("Selected")) Then
                             Try
                                 SetMsg(washCurrent, lblDocumentHistory, "->")
                                 DeleteRecentDocs()
@@ -128,7 +126,7 @@ Public Class frmAppRun
                         ' Only cookies checks IsStartElement, so a matching end tag does not run
                         ' the cookie wash a second time.
                         If xmlrItems.IsStartElement Then
-                            If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                            If CBool(xmlrItems.GetAttribute("Selected")) Then
                                 Try
                                     SetMsg(washCurrent, lblIECookies, "->")
                                     DeleteCookie()
@@ -144,7 +142,7 @@ Public Class frmAppRun
                             End If
                         End If
                     Case "ietempfiles"
-                        If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                        If CBool(xmlrItems.GetAttribute("Selected")) Then
                             Try
                                 SetMsg(washCurrent, lblIETempFiles, "->")
                                 DeleteIETempFiles()
@@ -159,7 +157,7 @@ Public Class frmAppRun
                             End Try
                         End If
                     Case "ieautocomplete"
-                        If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                        If CBool(xmlrItems.GetAttribute("Selected")) Then
                             Try
                                 SetMsg(washCurrent, lblIEAutoComplete, "->")
                                 DeleteAutoComplete()
@@ -174,7 +172,7 @@ Public Class frmAppRun
                             End Try
                         End If
                     Case "recyclebin"
-                        If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                        If CBool(xmlrItems.GetAttribute("Selected")) Then
                             Try
                                 SetMsg(washCurrent, lblRecycleBin, "->")
                                 EmptyRecycleBin()
@@ -189,7 +187,7 @@ Public Class frmAppRun
                             End Try
                         End If
                     Case "runhistory"
-                        If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                        If CBool(xmlrItems.GetAttribute("Selected")) Then
                             Try
                                 SetMsg(washCurrent, lblRunHistory, "->")
                                 DeleteRunHistory()
@@ -204,7 +202,7 @@ Public Class frmAppRun
                             End Try
                         End If
                     Case "tempfiles"
-                        If CBool(xmlrItems.GetAttribute("Selected")) = blnSelected Then
+                        If CBool(xmlrItems.GetAttribute("Selected")) Then
                             Try
                                 SetMsg(washCurrent, lblTempFiles, "->")
                                 DeleteTempFiles()

@@ -23,11 +23,10 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Const SaveChanges As Boolean = True
         Dim fForm As Form
         Try
             ' Check if changes are yet to be applied
-            If btnApply.Enabled = SaveChanges Then
+            If btnApply.Enabled Then
                 If MessageBox.Show("Do you want to apply changes before quitting?", _
                     "Ki-Washer Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question, _
                     MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
@@ -75,21 +74,19 @@ Public Class frmMain
     End Sub
 
     Private Sub chkIECookies_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIECookies.CheckedChanged
-        Const Checked As Boolean = True
 
-        If chkIECookies.Checked = Checked Then
+        If chkIECookies.Checked Then
             btnKeep.Enabled = True
         Else
             btnKeep.Enabled = False
         End If
     End Sub
     Private Sub btnKeep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKeep.Click
-        Const Success As Boolean = True
         Dim fform As frmCookiesOptions
 
         Try
             fform = New frmCookiesOptions
-            If fform.PopulateCookies = Success Then
+            If fform.PopulateCookies Then
                 fform.ShowDialog()
             Else
                 MessageBox.Show("Error occured while displaying Cookies option", "Ki-Washer Error", MessageBoxButtons.OK, MessageBoxIcon.None)
@@ -197,33 +194,31 @@ Public Class frmMain
 
     'Toggle button status
     Private Sub lvwCustom_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lvwCustom.ItemCheck
-        Const Checked As Boolean = True
-        Const Unchecked As Boolean = False
         Dim Number As Integer
         Dim itemCnt As Integer
-        Dim itemFound As Boolean = Unchecked
-        Dim itemChanged As Boolean = Unchecked
+        Dim itemFound As Boolean = False
+        Dim itemChanged As Boolean = False
 
         Try
             ' if selectedcustom items exists (opening edit), then check if the item changed matches with
             ' those selected values
             If Not SelectedCustomItems Is Nothing Then
                 For itemCnt = 0 To lvwCustom.Items.Count - 1
-                    itemFound = Unchecked
+                    itemFound = False
                     For Number = 0 To UBound(SelectedCustomItems)
                         ' set to true if current item is in SelectedCustomItems
                         If lvwCustom.Items(itemCnt).Text = SelectedCustomItems(Number) Then
-                            itemFound = Checked
+                            itemFound = True
                             Exit For
                         End If
                     Next
 
-                    If itemFound = Checked Then
+                    If itemFound Then
                         ' IF ITEM CHECKED EXISTS IN SELECTED CUSTOMS ITEMS i.e. i.e. form was open in edit mode
                         ' on removing an item from selected values, enable apply and disable run
                         If lvwCustom.Items(itemCnt).Text = lvwCustom.Items(e.Index).Text Then
                             If e.NewValue = CheckState.Unchecked Then
-                                itemChanged = Checked
+                                itemChanged = True
                                 Exit For
                             Else
                                 ' on adding an item to selected values, check value of every other
@@ -234,8 +229,8 @@ Public Class frmMain
                             ' on adding/removing an item other than the one clicked on, 
                             ' enable apply, disable run if
                             ' item is unchecked
-                            If lvwCustom.Items(itemCnt).Checked = Unchecked Then
-                                itemChanged = Checked
+                            If Not lvwCustom.Items(itemCnt).Checked Then
+                                itemChanged = True
                                 Exit For
                             End If
                         End If
@@ -243,7 +238,7 @@ Public Class frmMain
                         ' ITEM CHECKED IS NOT SELECTED BUT OTHER ITEMS ARE 
                         If lvwCustom.Items(itemCnt).Text = lvwCustom.Items(e.Index).Text Then
                             If e.NewValue = CheckState.Checked Then
-                                itemChanged = Checked
+                                itemChanged = True
                                 Exit For
                             Else
                                 ' on removing an item from selected values, check value of every other
@@ -254,8 +249,8 @@ Public Class frmMain
                             ' on adding/removing an item other than the one clicked on, 
                             ' enable apply, disable run if
                             ' item is checked
-                            If lvwCustom.Items(itemCnt).Checked = Checked Then
-                                itemChanged = Checked
+                            If lvwCustom.Items(itemCnt).Checked Then
+                                itemChanged = True
                                 Exit For
                             End If
 
@@ -269,7 +264,7 @@ Public Class frmMain
                 For itemCnt = 0 To lvwCustom.Items.Count - 1
                     If lvwCustom.Items(itemCnt).Text = lvwCustom.Items(e.Index).Text Then
                         If e.NewValue = CheckState.Checked Then
-                            itemChanged = Checked
+                            itemChanged = True
                             Exit For
                         Else
                             ' on removing an item from selected values, check value of every other
@@ -280,8 +275,8 @@ Public Class frmMain
                         ' on adding/removing an item other than the one clicked on, 
                         ' enable apply, disable run if
                         ' item is checked
-                        If lvwCustom.Items(itemCnt).Checked = Checked Then
-                            itemChanged = Checked
+                        If lvwCustom.Items(itemCnt).Checked Then
+                            itemChanged = True
                             Exit For
                         End If
 
@@ -294,7 +289,7 @@ Public Class frmMain
 
             ' As in ToggleApplyBtn, nothing changes while the form is hidden, as when Start checks the
             ' saved items.
-            If itemChanged = Checked AndAlso Visible Then
+            If itemChanged AndAlso Visible Then
                 btnApply.Enabled = True
                 btnRun.Enabled = False
             End If

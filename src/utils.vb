@@ -19,7 +19,6 @@ Public Class utils
     '' Es llamada repetidamente para un directorio completo
     ''*****************************************
     Sub DeleteFilesFolders(ByVal strSourcePath As String)
-        Dim blnTmp As Boolean = True
         Dim bytAttributes As FileAttributes
 
         ' A path that is not an existing directory is treated as a single file. If no such
@@ -32,7 +31,7 @@ Public Class utils
             Try
 
                 fiTmp = New FileInfo(strSourcePath)
-                If fiTmp.Exists = blnTmp Then
+                If fiTmp.Exists Then
                     ' Guarda los atributos actuales
                     bytAttributes = fiTmp.Attributes
                     ' Elimina los atributos de la carpeta
@@ -265,7 +264,6 @@ Public Class utils
     ''*****************************************
 #Region "Inicio con windows"
     Sub RunOnStartup(ByVal blnSet As Boolean)
-        Dim blnTmp As Boolean = True
         Dim rgyValue As RegistryKey
         Dim strTemp As String = "Software\Microsoft\Windows\CurrentVersion\Run"
         Dim strName, strPath, strTmp() As String
@@ -289,14 +287,14 @@ Public Class utils
             Next
 
             ' Borra si encontro el valor
-            If blnFound = blnTmp Then
+            If blnFound Then
                 ' Any existing entry is removed first. With blnSet False this only removes it.
                 ' With True it is written again with the current path.
                 rgyValue.DeleteValue(strName)
             End If
 
             ' Lo agrega si lo requiere
-            If blnSet = blnTmp Then
+            If blnSet Then
                 ' The value is the executable path followed by the " Auto" argument, under the
                 ' product name.
                 rgyValue.SetValue(strName, strPath)
