@@ -4,7 +4,7 @@ Module Common
 
 #Region " Common Declarations "
 
-    Structure BASICTIEMSDATA                       'Data Structure for holding Basic Options
+    Structure BASICITEMSDATA                       'Data Structure for holding Basic Options
         Dim DocHistory As Boolean
         Dim Cookies As Boolean
         Dim SelectedCookies() As String
@@ -18,7 +18,7 @@ Module Common
     End Structure
     Dim m_xmlPath, m_errorLog As String    'Independant variables to store the xmlPath and error log path
     'Variable to store basic data which can be retrieved and compared.
-    Public SavedData As BASICTIEMSDATA
+    Public SavedData As BASICITEMSDATA
     Public SelectedCookies() As String      'Custom configuration settings for cookies
     Public SelectedCustomItems() As String
 
