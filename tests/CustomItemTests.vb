@@ -1,4 +1,4 @@
-''' <summary>Jobs 8 to 13: custom items, Browse, About and FAQ.</summary>
+''' <summary>Custom items, Browse, About and FAQ.</summary>
 <TestFixture> Public Class CustomItemTests
 
     Private m_Folder As String

@@ -1,4 +1,4 @@
-''' <summary>Jobs 1 to 3: start, change tracking and Apply on the main window.</summary>
+''' <summary>Start, change tracking and Apply on the main window.</summary>
 <TestFixture> Public Class MainWindowTests
 
     <SetUp> Public Sub SetUp()

@@ -1,4 +1,4 @@
-''' <summary>Jobs 5 to 7: the wash window, its error log and the silent run.</summary>
+''' <summary>The wash window, its error log and the silent run.</summary>
 <TestFixture> Public Class WashTests
 
     <SetUp> Public Sub SetUp()

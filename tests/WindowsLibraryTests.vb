@@ -1,8 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Jobs 4, 5a to 5c, 5e, 11 and 14, which reach the stand-ins of wininet, shell32 and user32 and
-''' the update server.
+''' The cookie keep list, the washes, Browse and the update check, which reach the stand-ins of
+''' wininet, shell32 and user32 and the update server.
 ''' </summary>
 <TestFixture> Public Class WindowsLibraryTests
 
