@@ -386,11 +386,11 @@ Public Class frmAppRun
         ' Clears the user temp folder first, then the Windows Temp folder next to the System
         ' folder.
         objclsUtils.DeleteFilesFolders(Path.GetTempPath)
-        Dim strMyDocumentPath As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
+        Dim strWindowsTempPath As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
         ' For a System folder of C:\Windows\System32, InStrRev gives 11, Substring(0, 11) is
         ' "C:\Windows\", and the result is "C:\Windows\Temp".
-        strMyDocumentPath = strMyDocumentPath.Substring(0, InStrRev(strMyDocumentPath, "\")) & "Temp"
-        objclsUtils.DeleteFilesFolders(strMyDocumentPath)
+        strWindowsTempPath = strWindowsTempPath.Substring(0, InStrRev(strWindowsTempPath, "\")) & "Temp"
+        objclsUtils.DeleteFilesFolders(strWindowsTempPath)
         lblDisplay.Text = mintFileCount.ToString & " item(s) deleted."
 
         objclsUtils = Nothing

@@ -98,7 +98,7 @@ Public Class frmMain
             Common.ToggleApplyBtn(Me)
         End Try
     End Sub
-    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
     Private Sub ToggleButtonStatus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIECookies.CheckedChanged, _

@@ -48,30 +48,30 @@ Public Class utils
         Else
             Dim bytTmpAttributes As FileAttributes
             ' Borra los subdirectorios
-            Dim strTmp As DirectoryInfo
-            Dim astrTmp() As DirectoryInfo = dirInfo.GetDirectories
+            Dim dirSub As DirectoryInfo
+            Dim adirSub() As DirectoryInfo = dirInfo.GetDirectories
 
-            For Each strTmp In astrTmp
+            For Each dirSub In adirSub
                 Try
                     ' Almacena el valor actual de los atributos del directorio
-                    bytTmpAttributes = strTmp.Attributes
+                    bytTmpAttributes = dirSub.Attributes
 
                     ' Elimina los atributos del directorio
-                    strTmp.Attributes = FileAttributes.Normal
+                    dirSub.Attributes = FileAttributes.Normal
                     ' Recursing first clears the read-only flags of everything below this
                     ' folder. Without that, the recursive Delete(True) could fail on read-only
                     ' files.
-                    DeleteFilesFolders(strSourcePath & "\" & strTmp.ToString())
+                    DeleteFilesFolders(strSourcePath & "\" & dirSub.ToString())
 
                     ' This line is reached only if the recursion returned, so any failure here
                     ' leaves the subfolder in place and goes to the Catch.
-                    strTmp.Delete(True)
+                    dirSub.Delete(True)
                     ' DisplayDetails is raised only after a successful delete, and it reports
                     ' the short name, not the full path.
-                    RaiseEvent DisplayDetails(strTmp.Name)
+                    RaiseEvent DisplayDetails(dirSub.Name)
                 Catch oEx As Exception
                     ' Si se borra el directorio verifica sus atributos originales
-                    RestoreAttributes(strTmp, bytTmpAttributes)
+                    RestoreAttributes(dirSub, bytTmpAttributes)
                 End Try
             Next
 
@@ -109,29 +109,29 @@ Public Class utils
         '' Limpiar atributos...
         dirInfo.Attributes = FileAttributes.Normal
         ' Borra los subdirectorios
-        Dim strTmp As DirectoryInfo
+        Dim dirSub As DirectoryInfo
         Dim bytTmpAttributes As FileAttributes
 
-        Dim astrTmp() As DirectoryInfo = dirInfo.GetDirectories
+        Dim adirSub() As DirectoryInfo = dirInfo.GetDirectories
 
         ' If GetDirectories throws, the exception leaves this method and the folder keeps the
         ' Normal attribute.
-        For Each strTmp In astrTmp
+        For Each dirSub In adirSub
             Try
                 ' Almacena el valor actual de los atributos del directorio
-                bytTmpAttributes = strTmp.Attributes
+                bytTmpAttributes = dirSub.Attributes
 
                 ' Elimina los atributos del directorio
-                strTmp.Attributes = FileAttributes.Normal
+                dirSub.Attributes = FileAttributes.Normal
                 ' The same strType goes down every level, so cookie entries in nested
                 ' temporary folders are kept as well.
-                DeleteSystemFilesFolders(strSourcePath & "\" & strTmp.ToString(), strType)
+                DeleteSystemFilesFolders(strSourcePath & "\" & dirSub.ToString(), strType)
 
-                strTmp.Delete(True)
-                RaiseEvent DisplayDetails(strTmp.Name)
+                dirSub.Delete(True)
+                RaiseEvent DisplayDetails(dirSub.Name)
             Catch oEx As Exception
                 ' Si se borra el directorio verifica sus atributos originales
-                RestoreAttributes(strTmp, bytTmpAttributes)
+                RestoreAttributes(dirSub, bytTmpAttributes)
             End Try
         Next
         ' Borra los archivos del folder
@@ -181,20 +181,17 @@ Public Class utils
         Dim rgyKey As RegistryKey
 
         ' strValue is "HIVE\subkey path\name", e.g. "HKEY_CURRENT_USER\Software\X\Name" gives
-        ' value "HKEY_CURRENT_USER", key "Software\X" and endKey "Name". With fewer than two
+        ' hive "HKEY_CURRENT_USER", key "Software\X" and endKey "Name". With fewer than two
         ' backslashes, Substring gets a negative length and throws.
-        Dim value As String = strValue.Substring(0, InStr(strValue, "\") - 1)
-        Dim key As String = strValue.Substring(Trim(value).Length + 1)
+        Dim hive As String = strValue.Substring(0, InStr(strValue, "\") - 1)
+        Dim key As String = strValue.Substring(Trim(hive).Length + 1)
         key = key.Substring(0, InStrRev(key, "\") - 1)
         ' InStrRev is 1-based, so its result is the 0-based index just past the last
         ' backslash.
         Dim endKey As String = strValue.Substring(InStrRev(strValue, "\"))
-        Dim str As String
-
-        str = value.ToUpper
         ' Only full hive names match, in any case. For any other name rgyKey stays Nothing and
         ' nothing is deleted.
-        Select Case str
+        Select Case hive.ToUpper
             Case "HKEY_CLASSES_ROOT"
                 rgyKey = Registry.ClassesRoot.OpenSubKey(key, True)
             Case "HKEY_CURRENT_USER"
@@ -264,23 +261,23 @@ Public Class utils
     ''*****************************************
 #Region "Inicio con windows"
     Sub RunOnStartup(ByVal blnSet As Boolean)
-        Dim rgyValue As RegistryKey
-        Dim strTemp As String = "Software\Microsoft\Windows\CurrentVersion\Run"
-        Dim strName, strPath, strTmp() As String
+        Dim rgyKey As RegistryKey
+        Dim strRunKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
+        Dim strName, strPath, astrNames() As String
         Dim intLoop As Integer
         Dim blnFound As Boolean
 
         ' If the Run key cannot be opened for writing, nothing is changed.
-        rgyValue = Registry.CurrentUser.OpenSubKey(strTemp, True)
+        rgyKey = Registry.CurrentUser.OpenSubKey(strRunKey, True)
         strName = Application.ProductName
         strPath = Application.ExecutablePath & " Auto"
 
-        If rgyValue Is Nothing = False Then
+        If rgyKey Is Nothing = False Then
             ' Saca la lista de valores actuales (el inicio)
-            strTmp = rgyValue.GetValueNames
+            astrNames = rgyKey.GetValueNames
             ' Busca el directorio
-            For intLoop = 0 To UBound(strTmp)
-                If strTmp(intLoop) = strName Then
+            For intLoop = 0 To UBound(astrNames)
+                If astrNames(intLoop) = strName Then
                     blnFound = True
                     Exit For
                 End If
@@ -290,16 +287,16 @@ Public Class utils
             If blnFound Then
                 ' Any existing entry is removed first. With blnSet False this only removes it.
                 ' With True it is written again with the current path.
-                rgyValue.DeleteValue(strName)
+                rgyKey.DeleteValue(strName)
             End If
 
             ' Lo agrega si lo requiere
             If blnSet Then
                 ' The value is the executable path followed by the " Auto" argument, under the
                 ' product name.
-                rgyValue.SetValue(strName, strPath)
+                rgyKey.SetValue(strName, strPath)
             End If
-            rgyValue.Close()
+            rgyKey.Close()
         End If
     End Sub
 
