@@ -84,7 +84,6 @@ Public Class SpecificDirectoryDialog
 
         Dim bi As New BROWSEINFO
         Dim strInitialDir As IntPtr
-        Dim strTmp As IntPtr
         Dim result As IntPtr
         Dim pBuffer As StringBuilder
         Dim blnPicked As Boolean
@@ -92,7 +91,6 @@ Public Class SpecificDirectoryDialog
         ' This memory must stay allocated until SHBrowseForFolder returns, because the
         ' callback reads it then.
         strInitialDir = Marshal.StringToHGlobalAuto(initialFolder)
-        strTmp = Marshal.StringToHGlobalAuto(Title)
 
         bi.hWndOwner = ownerHandle
         bi.lpszTitle = Title
@@ -111,7 +109,6 @@ Public Class SpecificDirectoryDialog
             If blnPicked Then m_Selected = pBuffer.ToString()
         End If
         Marshal.FreeHGlobal(strInitialDir)
-        Marshal.FreeHGlobal(strTmp)
         ' The returned item list is owned by the caller and freed here. Freeing Zero does
         ' nothing.
         Marshal.FreeCoTaskMem(result)

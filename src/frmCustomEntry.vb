@@ -242,7 +242,7 @@ Public Class frmCustomEntry
 
             End Select
 
-        Catch Exception As Exception
+        Catch ex As Exception
             MessageBox.Show("Error in saving the data", "Melberen-Washer Error")
         Finally
             ErrData = Nothing
@@ -279,7 +279,6 @@ Public Class frmCustomEntry
     End Sub
 
     Private Sub ValidateValueField(ByRef Errctrl As TextBox)
-        Dim bResult As Boolean = True
         Dim lngX As Integer
 
         If Trim(Me.txtValue.Text).Length = 0 Then

@@ -56,8 +56,6 @@ Public Class recyclebin
 #Region "Vaciado del recycle bin"
     ' Vaciar el Recycle Bin
     Sub EmptyRecycleBin(ByVal intHandle As IntPtr)
-        Dim uTemp As New SHQUERYRBINFO
-        uTemp.cbSize = Len(uTemp)
         ' A null root path empties the recycle bins of all drives. Only the confirmation is
         ' suppressed, so the progress window and sound still appear.
         SHEmptyRecycleBin(intHandle, vbNullString, SHERB_NOCONFIRMATION)
