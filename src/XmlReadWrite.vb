@@ -236,7 +236,7 @@ Public Class XmlReadWrite
     End Sub
 
     'Read a custom xml file
-     Public Sub ReadCustomEntry(ByVal strItem As String, ByRef Folders() As String, ByRef RegEntries() As String)
+    Public Sub ReadCustomEntry(ByVal strItem As String, ByRef Folders() As String, ByRef RegEntries() As String)
         Dim xmlIn As Xml.XmlTextReader
         Dim strValue As String
 
@@ -270,7 +270,7 @@ Public Class XmlReadWrite
             xmlIn.Close()
         End Try
         xmlIn = Nothing
-      End Sub
+    End Sub
     Public Sub ReadCustomXml(ByRef main As frmMain)
         Dim xmlIn As Xml.XmlTextReader
         Dim i As Integer

@@ -53,7 +53,6 @@ Public Class frmCustomEntry
     End Sub
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        Dim bResult As Boolean = True
         Dim frmFolderBrowserOld As DirectoryDialog
         Dim frmFolderBrowserNew As SpecificDirectoryDialog
 
@@ -70,8 +69,7 @@ Public Class frmCustomEntry
             Else
                 frmFolderBrowserNew = New SpecificDirectoryDialog
                 frmFolderBrowserNew.Title = "Select Folder"
-                bResult = frmFolderBrowserNew.ShowDialog(Me.txtValue.Text, Me.Handle)
-                If bResult = True Then
+                If frmFolderBrowserNew.ShowDialog(Me.txtValue.Text, Me.Handle) Then
                     Me.txtValue.Text = frmFolderBrowserNew.Selected
                 End If
             End If

@@ -357,7 +357,7 @@ Public Class frmMain
         Dim VersionTobeChecked As String
         Dim VersionStr As String
         Dim newVersionStr() As String
-        Dim myArray() As String
+        Dim VersionFields() As String
 
         Try
             'open stream to the site. Downloads the comma delimited version file
@@ -372,10 +372,10 @@ Public Class frmMain
             ' read the stream and break into version and size string
             Dim srIn1 As New System.IO.StreamReader(objStream)
             SizeStr = srIn1.ReadToEnd()
-            myArray = SizeStr.Split(",")
-            If Not myArray Is Nothing Then
-                VersionStr = myArray(0)
-                SizeStr = myArray(1)
+            VersionFields = SizeStr.Split(",")
+            If Not VersionFields Is Nothing Then
+                VersionStr = VersionFields(0)
+                SizeStr = VersionFields(1)
             Else
                 MessageBox.Show("Error occured while checking for update. Please try again later", _
                                 "Ki-Washer Error", MessageBoxButtons.OK, MessageBoxIcon.Stop)
